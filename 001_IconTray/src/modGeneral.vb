@@ -35,10 +35,13 @@ Module modGeneral
     Public sMachineID As String 
     Public sEvaluationID As String 
     Public sRegistrationID As String 
+    Public sProgName As String
+    Public sCustomerName As String
+    Public sLicenseNumber As String
     Public sSelectedImage As String 
     Public sFirstRun As String = vbNullString
     Public REGCODE As String 
-    Public bRegister As Boolean 
+    Public bRegistered As Boolean 
     Public bCancelflag As Boolean
     Public bSSCancel As Boolean 
     Public dtFirstRunDate As DateTime 
@@ -48,6 +51,14 @@ Module modGeneral
     Public nThumbHeight As Integer 
     Public nBMWidth As Integer  
     Public nBMHeight As Integer  
+
+    <STAThread()> Public Sub Main()
+        sProgramName = "Icon Tray"
+        sVersion = "1.0"
+        sProductURL = "https://www.vendor.example/icontray"
+        sRegFile = Path.Combine(sAppPath, "IconTray.lic")
+        Application.Run(New Register)
+    End Sub
 
     Dim KEY_64() As Byte = {&H1, &H2, &H3, &H4, &H5, &H6, &H7, &H8}
     Dim IV_64() As Byte = {&H1, &H2, &H3, &H4, &H5, &H6, &H7, &H8}
@@ -143,7 +154,7 @@ Module modGeneral
         If sTemp = vbNullString Or sTemp = "" Then Exit Sub
         If sTemp = REGCODE Then
             SaveRegFile()
-            bRegister = True
+            bRegistered = True
             MessageBox.Show("Thank you for purchasing """ + modGeneral.sProgramName + """", _
             "REGISTERED COPY ACTIVATED", MessageBoxButtons.OK, MessageBoxIcon.Information)
         Else
@@ -163,5 +174,41 @@ Module modGeneral
         oStreamWriter.Close()
         oStreamWriter.Dispose()
         oStreamWriter = Nothing
+    End Sub
+
+    Public Sub SaveRegInfo()
+        'saves the licence line in the six-field layout that GetRegInfo reads back
+        Dim oStreamWriter As StreamWriter
+        oStreamWriter = File.CreateText(sRegFile)
+        oStreamWriter.WriteLine(Encrypt(dtFirstRunDate & "`" & sProgName & "`" & sVersion & "`" & _
+            sCustomerName & "`" & sLicenseNumber & "`" & sMachineID))
+        oStreamWriter.Close()
+    End Sub
+
+    Public Sub ThumbnailInFrame(ByVal sImageFile As String, ByVal nSize As Integer, ByVal picDest As PictureBox)
+        Try
+            Using imgSource As Image = Image.FromFile(sImageFile)
+                Dim nRatio As Single = imgSource.Width / imgSource.Height
+
+                'fit the longer side to the frame and keep the aspect ratio
+                If nRatio > 1 Then
+                    nThumbWidth = nSize
+                    nThumbHeight = nSize / nRatio
+                Else
+                    nThumbHeight = nSize
+                    nThumbWidth = nSize * nRatio
+                End If
+
+                Dim bmThumb As New Bitmap(nThumbWidth, nThumbHeight)
+                Dim g As Graphics = Graphics.FromImage(bmThumb)
+                g.InterpolationMode = Drawing2D.InterpolationMode.HighQualityBicubic
+                g.DrawImage(imgSource, 0, 0, nThumbWidth, nThumbHeight)
+                g.Dispose()
+
+                picDest.Image = bmThumb
+            End Using
+        Catch ex As Exception
+            MessageBox.Show(ex.Message, "ERROR", MessageBoxButtons.OK, MessageBoxIcon.Error)
+        End Try
     End Sub
 End Module

@@ -1,0 +1,4 @@
+Public Class frmBlankScreen
+    Inherits System.Windows.Forms.Form
+
+End Class

@@ -1,0 +1,4 @@
+Public Class frmDisplayImage
+    Inherits System.Windows.Forms.Form
+
+End Class
