@@ -1,5 +1,3 @@
-Imports IconTray
-
 ' IconTray's licence check as a user meets it, and the screens behind it. Every licence file that a
 ' test writes is one that the check refuses.
 Public Class IconTrayTests

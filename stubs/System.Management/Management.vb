@@ -1,8 +1,6 @@
 ' Stand-in for System.Management on Mono, whose WMI searcher throws NotImplementedException.
 ' It holds only what IconTray's sGetMachineID calls, and answers the Win32_Processor class from
 ' this machine itself: one object for each physical processor listed in /proc/cpuinfo.
-Imports System.Collections.Generic
-Imports System.IO
 
 Public Class ManagementObjectSearcher
     Private ReadOnly sQuery As String
