@@ -3,7 +3,7 @@
 Public Class IconTrayTests
 
     Private ReadOnly sExe As String = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "IconTray.exe")
-    Private ReadOnly sLicence As String = Path.Combine(Path.GetDirectoryName(sExe), "IconTray.lic")
+    Private ReadOnly sLicence As String = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "IconTray.lic")
 
     <Fact>
     Public Sub StartWithoutLicenceFileIsRefused()

@@ -21,11 +21,12 @@ Public Class ManagementObjectSearcher
                 Dim nColon As Integer = sLine.IndexOf(":")
                 If nColon > 0 Then oInfo(sLine.Substring(0, nColon).Trim()) = sLine.Substring(nColon + 1).Trim()
             Next
-            If oSockets.Add(Info(oInfo, "physical id")) Then
+            Dim sSocket As String = Info(oInfo, "physical id")
+            If oSockets.Add(sSocket) Then
                 Dim oProcessor As New ManagementObject
                 oProcessor.Properties("SystemName") = Environment.MachineName
                 oProcessor.Properties("Name") = Info(oInfo, "model name")
-                oProcessor.Properties("DeviceID") = "CPU" & Info(oInfo, "physical id")
+                oProcessor.Properties("DeviceID") = "CPU" & sSocket
                 ' cpuinfo does not carry the CPUID registers that WMI's ProcessorID is made of.
                 oProcessor.Properties("ProcessorID") = ""
                 oProcessor.Properties("Manufacturer") = Info(oInfo, "vendor_id")
