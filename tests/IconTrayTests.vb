@@ -112,13 +112,16 @@ Public Class IconTrayTests
         Application.DoEvents()
         Assert.Equal("picture.png (400 x 200)", oForm.Text)
         Assert.Equal(New Rectangle(20, 10, 300, 200), oForm.Bounds)
-        Assert.Equal(New Rectangle(50, 0, 200, 200), oForm.picPreview.Bounds)
-        Assert.Equal(New Size(200, 100), oForm.picPreview.Image.Size)
+        ' The square fits the client area, inside the caption and borders.
+        Dim nSide As Integer = oForm.ClientSize.Height
+        Assert.Equal(New Rectangle(CInt((oForm.ClientSize.Width - nSide) / 2), 0, nSide, nSide), oForm.picPreview.Bounds)
+        Assert.Equal(New Size(nSide, CInt(nSide / 2)), oForm.picPreview.Image.Size)
 
         oForm.Size = New Size(250, 400)
         Application.DoEvents()
-        Assert.Equal(New Rectangle(0, 75, 250, 250), oForm.picPreview.Bounds)
-        Assert.Equal(New Size(250, 125), oForm.picPreview.Image.Size)
+        nSide = oForm.ClientSize.Width
+        Assert.Equal(New Rectangle(0, CInt((oForm.ClientSize.Height - nSide) / 2), nSide, nSide), oForm.picPreview.Bounds)
+        Assert.Equal(New Size(nSide, CInt(nSide / 2)), oForm.picPreview.Image.Size)
 
         oForm.Close()
         Assert.Equal({20, 10, 250, 400}, {hshAppSettings("Preview_WindowsLeft"), hshAppSettings("Preview_WindowsTop"), _

@@ -34,9 +34,12 @@ Public Class SetWallPaperTests
     <Theory>
     <InlineData("")>
     <InlineData("""/nowhere/picture.jpg~2~7""")>
+    <InlineData("""/nowhere/picture.jpg""")>
+    <InlineData("""{0}~2~7""")>
     Public Sub BadStartShowsErrorAndSetsNoWallPaper(ByVal sArgs As String)
         File.Delete(sWallPaper)
-        Using oProgram As New Program(sExe, sArgs)
+        ' {0} is Tests.dll, a file that is no image.
+        Using oProgram As New Program(sExe, String.Format(sArgs, Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Tests.dll")))
             oProgram.AnswerBox("ERROR")
             Assert.DoesNotContain("SystemParametersInfo", oProgram.Ends())
         End Using

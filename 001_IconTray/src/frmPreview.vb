@@ -68,29 +68,29 @@ Public Class frmPreview
   End Sub
 
   ''' <summary>
-  ''' Sizes the picture box as a square on the shorter side and centres it along the longer one.
-  ''' Example: 400 x 300 gives a 300 square at Left 50.
+  ''' Sizes the picture box as a square on the shorter side of the client area and centres it
+  ''' along the longer one. Example: a 400 x 300 client area gives a 300 square at Left 50.
   ''' </summary>
   Private Sub frmPreview_Resize(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Resize
     Dim newImageSize As Integer
 
     If bNoResize Then Exit Sub
 
-    If Me.Width < Me.Height Then
-      newImageSize = Me.Width
+    If Me.ClientSize.Width < Me.ClientSize.Height Then
+      newImageSize = Me.ClientSize.Width
     Else
-      newImageSize = Me.Height
+      newImageSize = Me.ClientSize.Height
     End If
 
     picPreview.Width = newImageSize
     picPreview.Height = newImageSize
 
     ThumbnailInFrame(sSelectedImage, newImageSize, picPreview)
-    If Me.Width < Me.Height Then
-      picPreview.Top = 0.5 * (Me.Height - picPreview.Height)
+    If Me.ClientSize.Width < Me.ClientSize.Height Then
+      picPreview.Top = 0.5 * (Me.ClientSize.Height - picPreview.Height)
       picPreview.Left = 0
     Else
-      picPreview.Left = 0.5 * (Me.Width - picPreview.Width)
+      picPreview.Left = 0.5 * (Me.ClientSize.Width - picPreview.Width)
       picPreview.Top = 0
     End If
 

@@ -41,17 +41,17 @@ Public Class Form1
         ' argument.
         If argsArray.GetUpperBound(0) > 0 Then
             ' The first argument holds all settings in one token split on "~": image path, fit
-            ' mode, interpolation mode, e.g. "C:\a.jpg~2~7". Fewer than three parts throws here,
-            ' before the Try.
-            Dim elemeArray As String() = ParseLine(argsArray(1))
-            sImageFile = elemeArray(0)
-            nFitMode = Convert.ToByte(elemeArray(1))
-            nInterpolationMode = Convert.ToInt16(elemeArray(2))
-            Me.Cursor = Cursors.WaitCursor
-            picWallPaper.Width = Screen.PrimaryScreen.Bounds.Width
-            picWallPaper.Height = Screen.PrimaryScreen.Bounds.Height
-            Dim sFileName As String = sPath & "wallpaper.bmp"
+            ' mode, interpolation mode, e.g. "C:\a.jpg~2~7". Fewer than three parts, or a part that
+            ' is no number, throws, and the Catch below reports it.
             Try
+                Dim elemeArray As String() = ParseLine(argsArray(1))
+                sImageFile = elemeArray(0)
+                nFitMode = Convert.ToByte(elemeArray(1))
+                nInterpolationMode = Convert.ToInt16(elemeArray(2))
+                Me.Cursor = Cursors.WaitCursor
+                picWallPaper.Width = Screen.PrimaryScreen.Bounds.Width
+                picWallPaper.Height = Screen.PrimaryScreen.Bounds.Height
+                Dim sFileName As String = sPath & "wallpaper.bmp"
 
                 If IO.File.Exists(sImageFile) Then
                     picOriginal.Image = Image.FromFile(sImageFile)
@@ -88,6 +88,8 @@ Public Class Form1
                                 If picOriginal.Image.Width > picOriginal.Image.Height Then ThumbnailInFrame(nFitMode, Screen.PrimaryScreen.Bounds.Height, picOriginal, picWallPaper) Else ThumbnailInFrame(nFitMode, Screen.PrimaryScreen.Bounds.Width, picOriginal, picWallPaper)
                             End If
                             picWallPaper.Image.Save(sFileName, Imaging.ImageFormat.Bmp)
+                        Case Else
+                            Throw New ArgumentOutOfRangeException("RESIZEMODE")
                     End Select
                     ' Passes both flags so the wallpaper is stored in the user profile and open
                     ' windows are told of the change.
@@ -98,6 +100,7 @@ Public Class Form1
                 End If
 
             Catch ex As Exception
+                MessageBox.Show(ex.Message, "ERROR", MessageBoxButtons.OK, MessageBoxIcon.Error)
                 Me.Close()
             Finally
                 Me.Cursor = Cursors.Default
@@ -139,7 +142,7 @@ Public Class Form1
             picDest.Image = bmThumb
 
             bmThumb = Nothing
-            g = Nothing
+            g.Dispose()
 
         Catch ex As Exception
             MessageBox.Show(ex.Message, "ERROR #2", MessageBoxButtons.OK, MessageBoxIcon.Error)
