@@ -44,10 +44,10 @@ Public Class Form1
             ' mode, interpolation mode, e.g. "C:\a.jpg~2~7". Fewer than three parts, or a part that
             ' is no number, throws, and the Catch below reports it.
             Try
-                Dim elemeArray As String() = ParseLine(argsArray(1))
-                sImageFile = elemeArray(0)
-                nFitMode = Convert.ToByte(elemeArray(1))
-                nInterpolationMode = Convert.ToInt16(elemeArray(2))
+                Dim settingsArray As String() = ParseLine(argsArray(1))
+                sImageFile = settingsArray(0)
+                nFitMode = Convert.ToByte(settingsArray(1))
+                nInterpolationMode = Convert.ToInt16(settingsArray(2))
                 Me.Cursor = Cursors.WaitCursor
                 picWallPaper.Width = Screen.PrimaryScreen.Bounds.Width
                 picWallPaper.Height = Screen.PrimaryScreen.Bounds.Height
@@ -112,7 +112,7 @@ Public Class Form1
 
     End Sub
 
-    Sub ThumbnailInFrame(ByVal nM As Byte, ByVal nFS As Integer, ByVal picSource As PictureBox, ByVal picDest As PictureBox)
+    Sub ThumbnailInFrame(ByVal nMode As Byte, ByVal nFrameSize As Integer, ByVal picSource As PictureBox, ByVal picDest As PictureBox)
 
         Try
             Dim nRatio As Single = picSource.Image.Width / picSource.Image.Height
