@@ -141,7 +141,6 @@ Public Class Form1
             ' The destination box now holds the bitmap, and callers save it from picDest.Image.
             picDest.Image = bmThumb
 
-            bmThumb = Nothing
             g.Dispose()
 
         Catch ex As Exception
@@ -150,10 +149,7 @@ Public Class Form1
     End Sub
     Private Shared Function ParseLine(ByVal oneLine As String) As String()
         ' "~" is not a regex metacharacter, so it splits on the literal character.
-        Dim regSeparators As String = "~"
-        Dim regex As Regex = New Regex(regSeparators)
-        Dim returnParameters As String() = regex.Split(oneLine)
-        Return returnParameters
+        Return Regex.Split(oneLine, "~")
     End Function 'ParseLine
 
 End Class
