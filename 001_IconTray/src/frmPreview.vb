@@ -17,42 +17,42 @@ Public Class frmPreview
   Dim bNoResize As Boolean = True
 
   Private Sub frmPreview_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
-    Dim c As String, r As String, w As String, h As String
-    Dim xx As String
+    Dim sWindowLeft As String, sWindowTop As String, sWindowWidth As String, sWindowHeight As String
+    Dim nLastBackslash As Integer
 
     ' The text after the last backslash is the file name shown in the caption.
-    xx = sSelectedImage.LastIndexOf("\")
+    nLastBackslash = sSelectedImage.LastIndexOf("\")
 
-    Me.Text = sSelectedImage.Substring(xx + 1) & " (" & nBMWidth.ToString & " x " & nBMHeight.ToString & ")"
+    Me.Text = sSelectedImage.Substring(nLastBackslash + 1) & " (" & nBMWidth.ToString & " x " & nBMHeight.ToString & ")"
 
-    r = hshAppSettings.Item("Preview_WindowsTop")
-    c = hshAppSettings.Item("Preview_WindowsLeft")
-    w = hshAppSettings.Item("Preview_WindowsWidth")
-    h = hshAppSettings.Item("Preview_WindowsHeight")
+    sWindowTop = hshAppSettings.Item("Preview_WindowsTop")
+    sWindowLeft = hshAppSettings.Item("Preview_WindowsLeft")
+    sWindowWidth = hshAppSettings.Item("Preview_WindowsWidth")
+    sWindowHeight = hshAppSettings.Item("Preview_WindowsHeight")
 
     ' An empty setting gives 0. Convert.ToInt16 throws on text that is not a number in
     ' -32768..32767.
-    If r = "" Then
+    If sWindowTop = "" Then
       Me.Top = 0
     Else
-      Me.Top = Convert.ToInt16(r)
+      Me.Top = Convert.ToInt16(sWindowTop)
     End If
 
-    If c = "" Then
+    If sWindowLeft = "" Then
       Me.Left = 0
     Else
-      Me.Left = Convert.ToInt16(c)
+      Me.Left = Convert.ToInt16(sWindowLeft)
     End If
-    If w = "" Then
+    If sWindowWidth = "" Then
       Me.Width = 0
     Else
-      Me.Width = Convert.ToInt16(w)
+      Me.Width = Convert.ToInt16(sWindowWidth)
     End If
     bNoResize = False
-    If h = "" Then
+    If sWindowHeight = "" Then
       Me.Height = 0
     Else
-      Me.Height = Convert.ToInt16(h)
+      Me.Height = Convert.ToInt16(sWindowHeight)
     End If
 
   End Sub
